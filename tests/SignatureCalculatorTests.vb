@@ -150,16 +150,16 @@ Public Class SignatureCalculatorTests
     Public Sub Drop_SignsOnTheLogAndFillsTheFileBoxes()
         Dim rom = WriteFile("a.bin", Pattern(24))
         Drop("siglog", rom)
-        Directory.CreateDirectory(Path.Combine(folder, "dir"))
-        File.Copy(rom, Path.Combine(folder, "dir", "b.bin"))
-        File.Copy(rom, Path.Combine(folder, "dir", "c.bin"))
-        Drop("siglog", Path.Combine(folder, "dir"))
+        Dim dir = Directory.CreateDirectory(Path.Combine(folder, "dir")).FullName
+        File.Copy(rom, Path.Combine(dir, "b.bin"))
+        File.Copy(rom, Path.Combine(dir, "c.bin"))
+        Drop("siglog", dir)
         Dim lines = Find(Of TextBox)("siglog").Text.Split({vbNewLine}, StringSplitOptions.RemoveEmptyEntries)
         Assert.Equal("a.bin = 769", lines(0))
         Assert.Equal({"b.bin = 769", "c.bin = 769"}, lines.Skip(1).OrderBy(Function(l) l))
         Drop("txtFile1", rom)
-        Drop("txtFile2", Path.Combine(folder, "dir", "b.bin"))
-        Assert.Equal({rom, Path.Combine(folder, "dir", "b.bin")}, {Find(Of TextBox)("txtFile1").Text, Find(Of TextBox)("txtFile2").Text})
+        Drop("txtFile2", Path.Combine(dir, "b.bin"))
+        Assert.Equal({rom, Path.Combine(dir, "b.bin")}, {Find(Of TextBox)("txtFile1").Text, Find(Of TextBox)("txtFile2").Text})
     End Sub
 
     <Fact>
@@ -180,7 +180,7 @@ Public Class SignatureCalculatorTests
 
     <Fact>
     Public Sub ClearSigs_EmptiesTheLog()
-        Calculate(0, WriteFile("empty.bin"))
+        Find(Of TextBox)("siglog").Text = "old.bin = 0"
         Find(Of Button)("Button1").PerformClick()
         Assert.Equal("", Find(Of TextBox)("siglog").Text)
     End Sub
