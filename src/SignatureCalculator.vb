@@ -139,6 +139,8 @@ Public Class SignatureCalculator
 
         FileName = Path.GetFileName(img1Path)
 
+        ' With no file chosen, or a cancelled dialog, nothing is done, as on the 9100 path.
+        If Not File.Exists(img1Path) Then Exit Sub
         Dim tempBytes As Byte() = File.ReadAllBytes(img1Path)
 
         Dim rangeFrom As Integer = 0
@@ -236,7 +238,8 @@ Public Class SignatureCalculator
     End Sub
 
     Private Sub siglog_DragEnter(sender As Object, e As DragEventArgs) Handles siglog.DragEnter
-        If e.Data.GetDataPresent(DataFormats.FileDrop) Then
+        ' ProcessFile signs only the 9010 types, so a drop is refused while a 9100 type is selected.
+        If e.Data.GetDataPresent(DataFormats.FileDrop) And fileType.Contains("9010") Then
             ' Without an effect other than None, the drop is refused and DragDrop never fires.
             e.Effect = DragDropEffects.All
         End If
@@ -354,7 +357,7 @@ Public Class SignatureCalculator
 
         maskval = txtMask.Text.ToLower
         ' txtMask_TextChanged keeps the "0x" prefix, so Substring(0, 2) always has two characters.
-        ' An invalid digit ends the calculation with no message.
+        ' An invalid digit, an empty mask or one above FFFF ends the calculation with no message.
         If maskval.Substring(0, 2) = "0x" Then
             maskval = maskval.Substring(2)
             'Verify valid hex
@@ -364,7 +367,11 @@ Public Class SignatureCalculator
                 End If
             Next
         End If
-        startAddress = Convert.ToUInt16(maskval, 16)
+        Try
+            startAddress = Convert.ToUInt16(maskval, 16)
+        Catch
+            Exit Sub
+        End Try
         stepping = Convert.ToInt32(numStepping.Value)
 
         If File.Exists(txtFile1.Text) Then
@@ -577,8 +584,9 @@ Public Class SignatureCalculator
         Else
             'Fluke 9010
             If chkDirectory.Checked Then
-                ' txtFile1 holds a folder here. Only its top-level files are processed, and each
-                ' gets its own log line.
+                ' txtFile1 holds a folder here; without one nothing is done. Only its top-level
+                ' files are processed, and each gets its own log line.
+                If Not Directory.Exists(txtFile1.Text) Then Exit Sub
                 Dim fileEntries As String() = Directory.GetFiles(txtFile1.Text, "*.*")
                 For FileLoopCount As Integer = 0 To fileEntries.Count - 1
                     img1Path = fileEntries(FileLoopCount)

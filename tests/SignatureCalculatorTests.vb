@@ -61,13 +61,15 @@ Public Class SignatureCalculatorTests
         Return seen
     End Function
 
-    ' Raises the drop through the control's own events, so the form's Handles wiring runs.
-    Private Sub Drop(target As String, dropped As String)
+    ' Raises the drop through the control's own events, so the form's Handles wiring runs. As in
+    ' WinForms, DragDrop is raised only when DragEnter takes the drop.
+    Private Sub Drop(target As String, dropped As String, Optional effect As DragDropEffects = DragDropEffects.All)
         Dim args As New DragEventArgs(New DataObject(DataFormats.FileDrop, {dropped}), 0, 0, 0, DragDropEffects.All, DragDropEffects.None)
         For Each raise In {"OnDragEnter", "OnDragDrop"}
             GetType(Control).GetMethod(raise, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(Find(Of Control)(target), {args})
+            If args.Effect = DragDropEffects.None Then Exit For
         Next
-        Assert.Equal(DragDropEffects.All, args.Effect)
+        Assert.Equal(effect, args.Effect)
     End Sub
 
     <Fact>
@@ -80,6 +82,7 @@ Public Class SignatureCalculatorTests
     <Fact>
     Public Sub Pod8_LogsHexWithoutLeadingZeros()
         Calculate(0, WriteFile("a.bin", Pattern(24)))
+        Calculate(0, "")
         Assert.Equal("a.bin = 769" & vbNewLine & "empty.bin = 0" & vbNewLine, Calculate(0, WriteFile("empty.bin")))
     End Sub
 
@@ -115,6 +118,7 @@ Public Class SignatureCalculatorTests
         Directory.CreateDirectory(Path.Combine(folder, "sub"))
         WriteFile(Path.Combine("sub", "skipped.bin"), 1)
         Find(Of CheckBox)("chkDirectory").Checked = True
+        Calculate(0, "")
         Dim lines = Calculate(0, folder).Split({vbNewLine}, StringSplitOptions.RemoveEmptyEntries)
         Assert.Equal({"a.bin = 769", "empty.bin = 0"}, lines.OrderBy(Function(l) l))
     End Sub
@@ -131,8 +135,10 @@ Public Class SignatureCalculatorTests
         Dim mask = Find(Of TextBox)("txtMask")
         mask.Text = "0x00f0"
         Find(Of Button)("btnCalculate").PerformClick()
-        mask.Text = "0xfg"
-        Find(Of Button)("btnCalculate").PerformClick()
+        For Each invalid In {"0xfg", "0x", "0x10000"}
+            mask.Text = invalid
+            Find(Of Button)("btnCalculate").PerformClick()
+        Next
         Assert.Equal("s.bin = C398" & vbNewLine & "s.bin = 001F" & vbNewLine, Find(Of TextBox)("siglog").Text)
     End Sub
 
@@ -154,6 +160,8 @@ Public Class SignatureCalculatorTests
         File.Copy(rom, Path.Combine(dir, "b.bin"))
         File.Copy(rom, Path.Combine(dir, "c.bin"))
         Drop("siglog", dir)
+        Find(Of ComboBox)("cboSelectType").SelectedIndex = 2
+        Drop("siglog", rom, DragDropEffects.None)
         Dim lines = Find(Of TextBox)("siglog").Text.Split({vbNewLine}, StringSplitOptions.RemoveEmptyEntries)
         Assert.Equal("a.bin = 769", lines(0))
         Assert.Equal({"b.bin = 769", "c.bin = 769"}, lines.Skip(1).OrderBy(Function(l) l))
