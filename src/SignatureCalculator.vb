@@ -10,7 +10,7 @@ Public Class SignatureCalculator
     Dim img1Path As String = ""
     Dim ROM1Bytes As Byte()
     Dim ROM2Bytes As Byte()
-    Dim startAddress As Integer
+    Dim mask As Integer
     Dim stepping As Integer
     Dim fileType As String = "9010_8"
     ''' <summary>
@@ -304,38 +304,37 @@ Public Class SignatureCalculator
         txtFile2.Text = sArray(0)
     End Sub
 
-    Public Function AccumulateSignature(ByRef fp1_data As Byte(), ByRef fp2_data As Byte(), ByVal svpos As Integer, ByVal dataMask As Byte, ByVal cnt As Integer, ByVal uChk As UInt16)
+    Public Function AccumulateSignature(ByRef fp1_data As Byte(), ByRef fp2_data As Byte(), ByVal mask As Integer, ByVal stepping As Byte, ByVal bit As Integer, ByVal uChk As UInt16)
 
         Dim i As Integer = 0
 
         Dim flen As Integer = fp1_data.Length
 
 
-        ' Callers pass the mask in svpos and the single bit being processed in cnt, from 0x8000
-        ' down to 1. A pass over the data runs only when that bit is set in the mask, so mask 0xff
-        ' gives 8 passes.
-        If Not (svpos And cnt) = 0 Then
+        ' bit is the single bit of the mask being processed, from 0x8000 down to 1. A pass over the
+        ' data runs only when that bit is set in the mask, so mask 0xff gives 8 passes.
+        If Not (mask And bit) = 0 Then
 
             ' The loop length comes from file 1 only, so file 2 must be at least as long.
             While (i < flen)
 
                 If fileType = "9100_8" Then
-                    uChk = StepLfsr(uChk, cnt, fp1_data(i))
+                    uChk = StepLfsr(uChk, bit, fp1_data(i))
                 ElseIf fileType = "9100_16_1" Then
                     ' This word is little-endian and takes two bytes per step: bytes 34 12 give
                     ' 0x1234. File 1 must have an even length.
-                    Dim tmp2 As UInt16 = fp1_data(i + 1)
-                    tmp2 = tmp2 << 8
-                    tmp2 = (tmp2 Or fp1_data(i))
-                    uChk = StepLfsr(uChk, cnt, tmp2)
+                    Dim word As UInt16 = fp1_data(i + 1)
+                    word = word << 8
+                    word = (word Or fp1_data(i))
+                    uChk = StepLfsr(uChk, bit, word)
                     i += 1
-                ElseIf (cnt < 256) And (dataMask = 1) Then
+                ElseIf (bit < 256) And (stepping = 1) Then
                     ' File 2's byte is clocked in before file 1's byte at the same index.
-                    uChk = StepLfsr(uChk, cnt, fp2_data(i))
-                    uChk = StepLfsr(uChk, cnt, fp1_data(i))
+                    uChk = StepLfsr(uChk, bit, fp2_data(i))
+                    uChk = StepLfsr(uChk, bit, fp1_data(i))
                 Else
-                    Dim L_16 As UInt16 = ReadWordAt(fp1_data, fp2_data, i)
-                    uChk = StepLfsr(uChk, cnt, L_16)
+                    Dim word As UInt16 = ReadWordAt(fp1_data, fp2_data, i)
+                    uChk = StepLfsr(uChk, bit, word)
                 End If
                 i += 1
             End While
@@ -344,16 +343,16 @@ Public Class SignatureCalculator
         Return uChk
 
     End Function
-    Public Function ReadWordAt(ByRef fp1_data As Byte(), ByRef fp2_data As Byte(), ByVal byteVal As Integer)
+    Public Function ReadWordAt(ByRef fp1_data As Byte(), ByRef fp2_data As Byte(), ByVal index As Integer)
         ' File 2 supplies the high byte: fp2 = 0x12 and fp1 = 0x34 give 0x1234.
-        Return (CUShort(fp2_data(byteVal)) << 8) Or fp1_data(byteVal)
+        Return (CUShort(fp2_data(index)) << 8) Or fp1_data(index)
     End Function
 
     Public Sub CalculateFromFiles()
         Dim maskval As String
         Dim loop_cnt As Int32
-        Dim uChk_high As UInt16
-        Dim testbyte As UInt16
+        Dim bit As UInt16
+        Dim signature As UInt16
 
         maskval = txtMask.Text.ToLower
         ' txtMask_TextChanged keeps the "0x" prefix, so Substring(0, 2) always has two characters.
@@ -368,7 +367,7 @@ Public Class SignatureCalculator
             Next
         End If
         Try
-            startAddress = Convert.ToUInt16(maskval, 16)
+            mask = Convert.ToUInt16(maskval, 16)
         Catch
             Exit Sub
         End Try
@@ -383,24 +382,24 @@ Public Class SignatureCalculator
                 ROM2Bytes = File.ReadAllBytes(txtFile2.Text)
             End If
 
-            uChk_high = &H8000US
-            testbyte = &H0US ' Initialise sum with zero
+            bit = &H8000US
+            signature = &H0US ' Initialise sum with zero
 
-            ' Bits are processed highest first and testbyte carries across passes, so changing the
+            ' Bits are processed highest first and signature carries across passes, so changing the
             ' order changes the result.
-            While uChk_high > 0
+            While bit > 0
 
-                testbyte = AccumulateSignature(ROM1Bytes, ROM2Bytes, startAddress, stepping, uChk_high, testbyte)
+                signature = AccumulateSignature(ROM1Bytes, ROM2Bytes, mask, stepping, bit, signature)
                 ' / is floating division. The last step, 1 / 2 = 0.5, rounds to even (0), which
                 ' ends the loop after 16 iterations.
-                uChk_high /= 2
+                bit /= 2
 
             End While
 
             If fileType = "9100_16_2" Then
-                siglog.AppendText(Path.GetFileName(txtFile1.Text) & "+" & Path.GetFileName(txtFile2.Text) & " = " & testbyte.ToString("X4") & vbNewLine)
+                siglog.AppendText(Path.GetFileName(txtFile1.Text) & "+" & Path.GetFileName(txtFile2.Text) & " = " & signature.ToString("X4") & vbNewLine)
             Else
-                siglog.AppendText(Path.GetFileName(txtFile1.Text) & " = " & testbyte.ToString("X4") & vbNewLine)
+                siglog.AppendText(Path.GetFileName(txtFile1.Text) & " = " & signature.ToString("X4") & vbNewLine)
             End If
 
 
@@ -415,7 +414,7 @@ Public Class SignatureCalculator
     ''' uMask picks the data bit to feed in. The new bit 0 is that data bit XOR bits 6, 8, 11 and 15
     ''' of the old value. Example: uChk = 0x0040 with data bit 0 gives 0x0081.
     ''' </summary>
-    Public Function StepLfsr(ByVal uChk As UInt16, ByVal uMask As UInt16, ByVal fSum As UInt16)
+    Public Function StepLfsr(ByVal uChk As UInt16, ByVal uMask As UInt16, ByVal data As UInt16)
         Dim tb6 As UInt16 = uChk And &H40US
         Dim tb8 As UInt16 = uChk And &H100US
         Dim tb11 As UInt16 = uChk And &H800US
@@ -425,7 +424,7 @@ Public Class SignatureCalculator
 
         ' The chain of Boolean equalities is true when an even number of the four taps are set.
         ' The two sides therefore differ exactly when data bit XOR feedback is 1.
-        If ((fSum And uMask) = 0) <> (tb15 = 0 = ((tb11 = 0) = ((tb8 = 0) = (tb6 = 0)))) Then
+        If ((data And uMask) = 0) <> (tb15 = 0 = ((tb11 = 0) = ((tb8 = 0) = (tb6 = 0)))) Then
             uChk = uChk Or 1
         End If
 
