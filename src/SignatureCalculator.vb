@@ -59,15 +59,15 @@ Public Class SignatureCalculator
         Dim result16 As UInt16 = 0
         ' Slots are read in array order 0 to 15. Each converts to Byte without loss, because XORs
         ' of bytes never exceed 255.
-        For Each b4 As Byte In shift_reg
+        For Each slot As Byte In shift_reg
             For i = 0 To 7
 
                 ' Only bit 0 survives the And 1 below, so this is the slot's low bit XOR bits 6,
                 ' 8, 11 and 15 of result16.
-                Dim bit = (b4 Xor ROR_16(result16))
+                Dim bit = (slot Xor TapFeedback(result16))
                 result16 <<= 1
                 result16 = result16 Or (bit And 1)
-                b4 >>= 1
+                slot >>= 1
 
             Next
         Next
@@ -87,17 +87,17 @@ Public Class SignatureCalculator
         Dim i As Integer
         For ifilepos As Integer = 0 To Data.Length - 1 Step 2
 
-            Dim data_byte As UInt32 = Data(ifilepos)
+            Dim data_word As UInt32 = Data(ifilepos)
             ' The word is big-endian: bytes 12 34 give 0x1234.
-            data_byte <<= 8
-            data_byte = data_byte Or Data(ifilepos + 1)
+            data_word <<= 8
+            data_word = data_word Or Data(ifilepos + 1)
 
             For tapsPosition As Integer = 0 To Taps.Length - 1
                 i = Taps(tapsPosition)
                 If (tapsPosition < Taps.Length - 1) Then
-                    data_byte = data_byte Xor shift_reg(i)
+                    data_word = data_word Xor shift_reg(i)
                 Else
-                    shift_reg(i) = data_byte
+                    shift_reg(i) = data_word
                 End If
 
                 i = i - 1
@@ -111,13 +111,13 @@ Public Class SignatureCalculator
         Next
 
         Dim result16 As UInt16 = 0
-        For Each b4 As Integer In shift_reg
+        For Each slot As Integer In shift_reg
             For i = 0 To 15
 
-                Dim bit As Integer = (b4 Xor ROR_16(result16))
+                Dim bit As Integer = (slot Xor TapFeedback(result16))
                 result16 <<= 1
                 result16 = result16 Or (bit And 1)
-                b4 >>= 1
+                slot >>= 1
 
             Next
         Next
@@ -127,7 +127,7 @@ Public Class SignatureCalculator
     End Function
 
     ' Feedback from taps 6, 8, 11 and 15
-    Private Shared Function ROR_16(ByVal reg As UInt16) As UInt16
+    Private Shared Function TapFeedback(ByVal reg As UInt16) As UInt16
         Return (reg >> 6) Xor (reg >> 8) Xor (reg >> 11) Xor (reg >> 15)
     End Function
 
