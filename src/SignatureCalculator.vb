@@ -210,7 +210,7 @@ Public Class SignatureCalculator
         End If
 
         ' Hex adds no padding, so 0x0ABC is logged as ABC, unlike the X4 format in the 9100 path.
-        siglog.AppendText(Path.GetFileName(FileName) + " = " + Hex(sig) & vbNewLine)
+        siglog.AppendText(FileName + " = " + Hex(sig) & vbNewLine)
 
         If siglog.Lines.Count > 15 Then
             siglog.ScrollBars = ScrollBars.Vertical
@@ -261,10 +261,10 @@ Public Class SignatureCalculator
 
         'Open the file(s) you drag and drop onto the textbox
         If e.Data.GetDataPresent(DataFormats.FileDrop) Then
-            Dim exists As Boolean
+            Dim isFolder As Boolean
             Dim fileEntries() As String = Nothing
             Dim sArray As String()
-            exists = True
+            isFolder = True
             sArray = e.Data.GetData(DataFormats.FileDrop)
 
             Try
@@ -274,11 +274,11 @@ Public Class SignatureCalculator
                 fileEntries = Directory.GetFiles(sArray(0), "*.*")
 
             Catch ex As Exception
-                exists = False
+                isFolder = False
             End Try
 
             'if it's a file
-            If exists = False Then
+            If isFolder = False Then
                 img1Path = sArray(0)
                 ProcessFile(False)
             Else
